@@ -1,0 +1,129 @@
+Imports NITGEN.SDK.NBioBSP.NBioAPI.Type
+
+''' <summary>Adicionar on each reader, through the form as the program joins it.</summary>
+Public Class LeitoresTestes
+
+    Public Sub New()
+        NovoColaborador()
+        PorDedo(7)
+    End Sub
+
+    Private Sub Guardar(ByVal quantas As Integer, ByVal tipo As TipoBio)
+        For i As Integer = 1 To quantas
+            Call New Biometria With {.Codigo = Codigo, .TipoBio = tipo, .Biometria = "AB"}.Insert(True, True)
+        Next
+    End Sub
+
+    Private Function Adicionar(ByVal relogio As String) As List(Of String)
+        Dim form = Abrir(Codigo.ToString, relogio)
+        Try
+            Return Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Finally
+            Assert.Equal(Guardadas().Count, form.dtgBio.Rows.Count)
+            form.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Sub TopdataGuardaOTemplateDasDuasCapturas()
+        Dim form = Abrir(Codigo.ToString, "14")
+        Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Dim bio = Guardadas().Single()
+        Assert.Equal(TipoBio.Topdata, bio.TipoBio)
+        Assert.Matches("^[0-9A-F]{800}$", bio.Biometria)
+        Assert.Equal(1, form.dtgBio.Rows.Count)
+        Assert.Equal("Concluido", form.lblStatusBio.Text)
+        Assert.Equal(64, form.pctBio.Image.Width)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Sub TopdataRecusaATerceiraESemDedoFalha()
+        Guardar(2, TipoBio.Topdata)
+        Assert.Equal({"Número máximo de biometrias atingido para o Topdata"}, Adicionar("14"))
+        NovoColaborador()
+        TirarDedo()
+        Assert.Equal({"Falha ao capturar a digital"}, Adicionar("14"))
+        Assert.Empty(Guardadas())
+    End Sub
+
+    <Theory>
+    <InlineData(QUALITY.IMPERFECT, "Ruim")>
+    <InlineData(QUALITY.BAD, "Qualidade Ruim")>
+    <InlineData(QUALITY.NORMAL, "Qualidade Normal")>
+    <InlineData(QUALITY.GOOD, "Qualidade Boa")>
+    <InlineData(QUALITY.EXCELLENT, "Qualidade Excelente")>
+    Sub VerificarDaNomeAQualidade(ByVal qualidade As QUALITY, ByVal texto As String)
+        Assert.Equal(texto, New Verificar().Qualidade(qualidade))
+    End Sub
+
+    <Fact>
+    Sub ControlIDGuardaOTemplateUnidoEMostraAImagem()
+        Dim form = Abrir(Codigo.ToString, "16")
+        Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Dim bio = Guardadas().Single()
+        Assert.Equal(TipoBio.CONTROLID, bio.TipoBio)
+        Assert.Matches("^[0-9A-F]{1024}$", bio.Biometria)
+        Assert.Equal(1, form.dtgBio.Rows.Count)
+        Assert.Equal(New Drawing.Size(64, 48), form.pctBio.Image.Size)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Sub ControlIDRecusaADecimaPrimeiraESemDedoFalha()
+        Guardar(10, TipoBio.CONTROLID)
+        Assert.Equal({"Número máximo de biometrias atingido para o Control ID"}, Adicionar("28"))
+        NovoColaborador()
+        TirarDedo()
+        Assert.StartsWith("Erro ao capturar biometria", Adicionar("27").Single())
+        Assert.Empty(Guardadas())
+    End Sub
+
+    <Fact>
+    Sub ControlIDIdentificaOLeitor()
+        Dim versao As String = Nothing, serie As String = Nothing, modelo As String = Nothing
+        Assert.True(New HamsterControlID().Identificar(versao, serie, modelo))
+        Assert.NotEmpty(versao)
+        Assert.NotEmpty(serie)
+        Assert.NotEmpty(modelo)
+    End Sub
+
+    <Fact>
+    Sub ZPMTiraTresCapturasEDaOTemplateEmHexa()
+        Dim mensagens As New List(Of String)
+        Dim ouvir As hamsterZPM.MessageEventEventHandler = Sub(msg, erro) mensagens.Add(msg)
+        AddHandler hamsterZPM.MessageEvent, ouvir
+        Try
+            Using zpm As New hamsterZPM
+                Assert.Matches("^[0-9A-F]{998}$", zpm.ObterBio(IntPtr.Zero))
+            End Using
+            Assert.Equal(4, mensagens.Count)
+            TirarDedo()
+            Using zpm As New hamsterZPM
+                Assert.Equal("TimeOut.", Assert.Throws(Of Exception)(Function() zpm.ObterBio(IntPtr.Zero)).Message)
+            End Using
+        Finally
+            RemoveHandler hamsterZPM.MessageEvent, ouvir
+        End Try
+    End Sub
+
+    <Fact>
+    Sub ZPMPeloFormularioGuardaORegistroERecusaODecimoPrimeiro()
+        Adicionar("4")
+        Dim bio = Guardadas().Single()
+        Assert.Equal(TipoBio.ZPM_cama, bio.TipoBio)
+        Assert.Equal(998, bio.Biometria.Length)
+        Guardar(9, TipoBio.ZPM_cama)
+        Assert.Equal({"Número máximo de biometrias atingido para o ZPM"}, Adicionar("4"))
+    End Sub
+
+    <Fact>
+    Sub KurumimGuardaOTemplateESemDedoNadaAcrescenta()
+        Adicionar("12")
+        Assert.Equal(TipoBio.KWREP, Guardadas().Single().TipoBio)
+        TirarDedo()
+        Adicionar("12")
+        Assert.Single(Guardadas())
+    End Sub
+
+End Class
