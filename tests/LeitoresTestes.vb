@@ -14,27 +14,28 @@ Public Class LeitoresTestes
         Next
     End Sub
 
-    Private Function Adicionar(ByVal relogio As String) As List(Of String)
+    ''' <summary>
+    ''' Clicks Adicionar on the form opened for the clock, answering OK; the grid must show what is
+    ''' stored. conferir sees the form before it closes. Returns the message boxes' texts.
+    ''' </summary>
+    Private Function Adicionar(ByVal relogio As String, Optional ByVal conferir As Action(Of frm_cadBio) = Nothing) As List(Of String)
         Dim form = Abrir(Codigo.ToString, relogio)
-        Try
-            Return Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
-        Finally
-            Assert.Equal(Guardadas().Count, form.dtgBio.Rows.Count)
-            form.Close()
-        End Try
+        Dim textos = Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Assert.Equal(Guardadas().Count, form.dtgBio.Rows.Count)
+        conferir?.Invoke(form)
+        form.Close()
+        Return textos
     End Function
 
     <Fact>
     Sub TopdataGuardaOTemplateDasDuasCapturas()
-        Dim form = Abrir(Codigo.ToString, "14")
-        Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Adicionar("14", Sub(form)
+                            Assert.Equal("Concluido", form.lblStatusBio.Text)
+                            Assert.Equal(64, form.pctBio.Image.Width)
+                        End Sub)
         Dim bio = Guardadas().Single()
         Assert.Equal(TipoBio.Topdata, bio.TipoBio)
         Assert.Matches("^[0-9A-F]{800}$", bio.Biometria)
-        Assert.Equal(1, form.dtgBio.Rows.Count)
-        Assert.Equal("Concluido", form.lblStatusBio.Text)
-        Assert.Equal(64, form.pctBio.Image.Width)
-        form.Close()
     End Sub
 
     <Fact>
@@ -59,14 +60,10 @@ Public Class LeitoresTestes
 
     <Fact>
     Sub ControlIDGuardaOTemplateUnidoEMostraAImagem()
-        Dim form = Abrir(Codigo.ToString, "16")
-        Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
+        Adicionar("16", Sub(form) Assert.Equal(New Drawing.Size(64, 48), form.pctBio.Image.Size))
         Dim bio = Guardadas().Single()
         Assert.Equal(TipoBio.CONTROLID, bio.TipoBio)
         Assert.Matches("^[0-9A-F]{1024}$", bio.Biometria)
-        Assert.Equal(1, form.dtgBio.Rows.Count)
-        Assert.Equal(New Drawing.Size(64, 48), form.pctBio.Image.Size)
-        form.Close()
     End Sub
 
     <Fact>
