@@ -46,13 +46,20 @@ Module Ajuda
         Return form
     End Function
 
-    ''' <summary>Puts a finger on the readers: a PGM image whose pixels follow the seed.</summary>
-    Sub PorDedo(ByVal semente As Integer)
-        Dim arquivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "dedo" & semente & ".pgm")
+    ''' <summary>Stores quantas fingerprints with this template for employee Codigo.</summary>
+    Sub Guardar(ByVal quantas As Integer, ByVal tipo As TipoBio, Optional ByVal template As String = "AB")
+        For i As Integer = 1 To quantas
+            Call New Biometria With {.Codigo = Codigo, .TipoBio = tipo, .Biometria = template}.Insert(True, True)
+        Next
+    End Sub
+
+    ''' <summary>Puts a finger on the readers: a 64 by 48 PGM image.</summary>
+    Sub PorDedo()
+        Dim arquivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "dedo.pgm")
         Dim cabecalho As Byte() = Text.Encoding.ASCII.GetBytes("P5 64 48 255" & vbLf)
         Dim pixels(64 * 48 - 1) As Byte
         For i As Integer = 0 To pixels.Length - 1
-            pixels(i) = CByte((i * semente + (i \ 64) * 37) Mod 256)
+            pixels(i) = CByte((i * 7 + (i \ 64) * 37) Mod 256)
         Next
         IO.File.WriteAllBytes(arquivo, cabecalho.Concat(pixels).ToArray())
         Environment.SetEnvironmentVariable("FINGER_IMAGE", arquivo)

@@ -6,15 +6,9 @@ Public Class FormularioTestes
         TirarDedo()
     End Sub
 
-    Private Function GuardarBiometria(ByVal template As String) As Biometria
-        Dim bio As New Biometria With {.Codigo = Codigo, .TipoBio = TipoBio.Topdata, .Biometria = template}
-        bio.Insert(True, True)
-        Return bio
-    End Function
-
     <Fact>
     Sub AbrirMostraColaboradorBiometriasELeitorDoRelogio()
-        GuardarBiometria("ABCD")
+        Guardar(1, TipoBio.Topdata, "ABCD")
         Dim form = Abrir(Codigo.ToString, "14")
         Assert.Equal("Teste", form.lblFunc.Text)
         Assert.Equal(1, form.dtgBio.Rows.Count)
@@ -42,8 +36,8 @@ Public Class FormularioTestes
 
     <Fact>
     Sub RemoverApagaASelecionadaERecarrega()
-        GuardarBiometria("AAAA")
-        Dim segunda = GuardarBiometria("BBBB")
+        Guardar(1, TipoBio.Topdata, "AAAA")
+        Guardar(1, TipoBio.Topdata, "BBBB")
         Dim form = Abrir(Codigo.ToString, "14")
         form.dtgBio.CurrentCell = form.dtgBio.Rows(1).Cells(1)
         Dim textos = Responder(DialogResult.Yes, Sub() form.btnRemove.PerformClick())
@@ -55,7 +49,7 @@ Public Class FormularioTestes
 
     <Fact>
     Sub SalvarGravaAsBiometriasMarcaOEnvioEEncerra()
-        GuardarBiometria("AAAA")
+        Guardar(1, TipoBio.Topdata, "AAAA")
         Sql("update colaboradoresEquipamento set dataAtualizacao = '2000-01-01' where codInternoColaboradores = @cod")
         Dim form = Abrir(Codigo.ToString, "14")
         Dim textos = Responder(DialogResult.OK, Sub() form.btn_salvar.PerformClick())
@@ -69,7 +63,7 @@ Public Class FormularioTestes
 
     <Fact>
     Sub SalvarAvisaQuandoUmaBiometriaNaoGravaEMantemAberto()
-        GuardarBiometria("AAAA")
+        Guardar(1, TipoBio.Topdata, "AAAA")
         Dim form = Abrir(Codigo.ToString, "14")
         Sql("delete from biometrias where codInternoColaboradores = @cod")
         Sql("delete from colaboradoresEquipamento where codInternoColaboradores = @cod")
@@ -82,7 +76,7 @@ Public Class FormularioTestes
 
     <Fact>
     Sub FecharComAlteracoesPerguntaENaoMantemAberto()
-        PorDedo(3)
+        PorDedo()
         Dim form = Abrir(Codigo.ToString, "12")
         Responder(DialogResult.OK, Sub() form.btnAdd.PerformClick())
         Dim textos = Responder(DialogResult.No, Sub() form.btnFechar.PerformClick())

@@ -5,13 +5,7 @@ Public Class LeitoresTestes
 
     Public Sub New()
         NovoColaborador()
-        PorDedo(7)
-    End Sub
-
-    Private Sub Guardar(ByVal quantas As Integer, ByVal tipo As TipoBio)
-        For i As Integer = 1 To quantas
-            Call New Biometria With {.Codigo = Codigo, .TipoBio = tipo, .Biometria = "AB"}.Insert(True, True)
-        Next
+        PorDedo()
     End Sub
 
     ''' <summary>
