@@ -10,8 +10,8 @@ Public Class IniciarLeitorTopData
     Public Export As New NBioAPI.Export(BioAPI)
     Dim Version As New NBioAPI.Type.VERSION
     ''' <summary>
-    ''' Returns False when the reader list is empty or the SDK throws. The message box appears only
-    ''' in the exception case.
+    ''' Returns False when the reader list is empty, the enumeration returns an error or the SDK
+    ''' throws. The message box appears only in the exception case.
     ''' </summary>
     Public Function IniciarLeitor() As Boolean
         Try
@@ -23,6 +23,8 @@ Public Class IniciarLeitorTopData
                 If NumDevice < 1 Then
                     Return False
                 End If
+            Else
+                Return False
             End If
         Catch ex As Exception
             MsgBox("Erro ao iniciar dispositivo")

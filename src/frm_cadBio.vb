@@ -22,13 +22,14 @@ Public Class frm_cadBio
         Try
 
             ' Removes what is stored first, then inserts each template; if an insert fails, the
-            ' loop stops and the templates after it are not inserted.
+            ' templates after it are still inserted and the error is shown once at the end.
             func.removeBiometrias()
+            Dim falhou As Boolean = False
 
             For Each bio1 As Biometria In func.Biometrias
                 If bio1.Insert(True, True) = 0 Then
-                    MsgBox("Erro ao salvar a Biometria", + MsgBoxStyle.Critical, "Atenção")
-                    Exit Sub
+                    falhou = True
+                    Continue For
                 End If
                 ' Atualizar StatusEnviarBiometria = "S"
                 BdObject.BDAdapterDpaRep.CreateCommand("Update colaboradoresEquipamento set statusEnvioBiometria = 'S', dataAtualizacao = @dataAtualizacao where codInternoColaboradores = @codInterno")
@@ -40,6 +41,10 @@ Public Class frm_cadBio
 
                 Application.DoEvents()
             Next
+            If falhou Then
+                MsgBox("Erro ao salvar a Biometria", + MsgBoxStyle.Critical, "Atenção")
+                Exit Sub
+            End If
 
             MsgBox("Biometria(s) salva com sucesso", MsgBoxStyle.Information, "Atenção")
 
@@ -54,7 +59,7 @@ Public Class frm_cadBio
 
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         'Verifica o Tipo do relogio
-        If cmbHamster.SelectedIndex <> -1 And func.Biometrias.Count <= 10 Then
+        If cmbHamster.SelectedIndex <> -1 AndAlso func.Biometrias.Count <= 10 Then
 
             'Pinsight
             If cmbHamster.SelectedItem.ToString = "ZPM - Cama" Then
@@ -80,8 +85,6 @@ Public Class frm_cadBio
                                 ' it runs only after this click handler has returned.
                                 Me.BeginInvoke(New AdicionarNaLista(AddressOf SalvarTemplate), ret, TipoBio.ZPM_cama)
                             End SyncLock
-                            'ativa o botão novamente
-                            btnAdd.Enabled = True
                         End If
 
 
@@ -92,6 +95,8 @@ Public Class frm_cadBio
                     ' The handler is on a shared event, so it is removed on every path to stop a
                     ' second click from attaching it twice.
                     RemoveHandler hamsterZPM.MessageEvent, AddressOf registrarErro
+                    'ativa o botão novamente
+                    btnAdd.Enabled = True
                 End Try
 
             End If
@@ -118,14 +123,14 @@ Public Class frm_cadBio
                             SyncLock Me
                                 Me.BeginInvoke(New AdicionarNaLista(AddressOf SalvarTemplate), templateHamster, TipoBio.Topdata)
                             End SyncLock
-                            'ativa o botão novamente
-                            btnAdd.Enabled = True
                         End If
 
                     Catch ex As Exception
                         MsgBox("Erro ao coletar biometria - " + ex.Message, MsgBoxStyle.Critical, "Erro grave")
                     End Try
                 End If
+                'ativa o botão novamente
+                btnAdd.Enabled = True
 
             End If
 
@@ -204,16 +209,21 @@ Public Class frm_cadBio
         func.Biometrias.Add(bio)
         ' The stored templates are removed and then every template in the list is inserted again,
         ' so the database ends up matching func.Biometrias.
+        ' A template that fails is reported once the others have been inserted.
         func.removeBiometrias()
+        Dim falhou As Boolean = False
 
         For Each bio1 As Biometria In func.Biometrias
             If bio1.Insert(True, True) = 0 Then
-                MsgBox("Erro ao salvar biometria", + MsgBoxStyle.Critical, "Atenção")
-                Exit Sub
+                falhou = True
             End If
 
             Application.DoEvents()
         Next
+        If falhou Then
+            MsgBox("Erro ao salvar biometria", + MsgBoxStyle.Critical, "Atenção")
+            Exit Sub
+        End If
 
         ' The load routine runs again to re-read the employee and rebind the grid from the
         ' database.
@@ -295,7 +305,7 @@ Public Class frm_cadBio
 
             'Monta o combo com os tipos de hamster
             cmbHamster.Items.Clear()
-            ' Only one reader is listed, chosen by the clock model code.
+            ' Only one reader is listed, chosen by the clock model code; an unknown code lists none.
             Select Case tipoRelogio
                 Case "14" 'SRE40
                     cmbHamster.Items.Add("Topdata - Hamster DX")
@@ -311,7 +321,7 @@ Public Class frm_cadBio
                     cmbHamster.Items.Add("Control ID - IDAcesso")
 
             End Select
-            cmbHamster.SelectedIndex = 0
+            If cmbHamster.Items.Count > 0 Then cmbHamster.SelectedIndex = 0
 
             ' The timer ticks every millisecond to copy the shared status and image onto the form.
             Coletor.Start()

@@ -53,8 +53,8 @@ Public Class HamsterControlID
 
     ''' <summary>
     ''' Each capture overwrites Imagem, Altura and Largura, so on return they describe the third
-    ''' sample. An empty capture at any stage throws a bare Exception, so callers see either a
-    ''' merged template or an exception.
+    ''' sample. An empty capture at any stage, or a failed merge, throws a bare Exception, so callers
+    ''' see either a merged template or an exception.
     ''' </summary>
     Public Function Template(ByRef Imagem As Byte(), ByRef Altura As UInt32, ByRef Largura As UInt32) As String
 
@@ -79,7 +79,9 @@ Public Class HamsterControlID
                 Extracao.ExtrairTemplate(TerceiraBiometria, Imagem, Largura, Altura)
                 If Not String.IsNullOrEmpty(TerceiraBiometria) Then
 
-                    _Bio.MergeTemplates(PrimeiraBiometria, SegundaBiometria, TerceiraBiometria, TemplateBio)
+                    If Not Merge(PrimeiraBiometria, SegundaBiometria, TerceiraBiometria, TemplateBio) Then
+                        Throw New Exception()
+                    End If
 
                 Else
 

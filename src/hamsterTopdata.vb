@@ -53,7 +53,8 @@ Public Class HamsterTopdata
     Dim StrBuilder As New StringBuilder
 
     ''' <summary>
-    ''' Exit Function on a capture or export failure returns Nothing instead of a template.
+    ''' Exit Function on a capture or export failure, or when the two captures do not match, returns
+    ''' Nothing instead of a template.
     ''' </summary>
     Public Function ExtracaoBiometriaTopdata() As String
 
@@ -107,10 +108,11 @@ Public Class HamsterTopdata
 
         End If
 
-        ' A mismatch only changes status. The template is still built from both samples.
+        ' A mismatch changes status and ends the enrollment without a template.
         ret = Bio.VerifyMatch(CapturedFIRAmostra1, CapturedFIRAmostra2, MesmaDigital, Nothing)
         If Not MesmaDigital Then
             status = "Digitais não conferem"
+            Exit Function
         End If
 
         ret = Bio.CreateTemplate(CapturedFIRAmostra1, CapturedFIRAmostra2, CapturedFIRTemplate, Nothing)
@@ -143,6 +145,7 @@ Public Class HamsterTopdata
         Dim ByteArray() As Byte
         Dim ByteStr As String
         ByteArray = ExportData2030.FingerData(0).Template(0).Data
+        StrBuilder.Clear()
         For Each Bit As Byte In ByteArray
             ' Each byte becomes two uppercase hex digits. For example, 10 gives "A", padded to
             ' "0A".

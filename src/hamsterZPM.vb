@@ -48,7 +48,7 @@ Class hamsterZPM
     End Function
 
     <DllImportAttribute("SPL_ASO15.dll", CharSet:=CharSet.Unicode, ExactSpelling:=True, SetLastError:=True)>
-    Shared Function SFEP_CaptureFingerImage(ByVal dwTimeOut As Long) As Integer
+    Shared Function SFEP_CaptureFingerImage(ByVal dwTimeOut As Integer) As Integer
     End Function
 
     ''' <summary>
@@ -120,11 +120,11 @@ Class hamsterZPM
 
                             Threading.Thread.Sleep(200)
                             bRet = SFEP_CreateTemplate(tmp(nCount * 498))
-                            nCount = nCount + 1
                             If bRet <> 0 Then
                                 MsgStr = "Qualidade Ruim.Tente novamente."
 
                             Else
+                                nCount = nCount + 1
                                 MsgStr = "Coloque seu Dedo."
 
                                 ' Waits for the finger to be lifted before the next capture. This
@@ -143,7 +143,7 @@ Class hamsterZPM
                     If nCount = 3 Then
 
                         bRet = SFEP_GetTemplateForRegister(tmp(0), Uptmp(0))
-                        If bRet = erros.ERR_FAIL_GEN Then
+                        If bRet <> 0 Then
                             Throw New Exception("Falha ao gerar Biometria. Tente Novamente")
                         End If
 

@@ -30,7 +30,7 @@ int SFEP_Uninitialize(void) { release(); initialized = 0; return 0; }
 int SFEP_SetConfig(void *hwnd) { return initialized ? 0 : ERR_NOT_USBDEV; }
 
 /* Reads the finger: width, height and maximum gray, then one byte a pixel. */
-int SFEP_CaptureFingerImage(long long timeout) {
+int SFEP_CaptureFingerImage(unsigned int timeout) {
     const char *name = getenv("FINGER_IMAGE");
     FILE *f = name ? fopen(name, "rb") : NULL;
     int width, height, max;

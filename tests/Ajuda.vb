@@ -13,6 +13,7 @@ Module Ajuda
 
     ''' <summary>Employee Codigo, named "Teste", with one equipment row and no fingerprints.</summary>
     Sub NovoColaborador()
+        Sql("drop trigger if exists recusa")
         Sql("delete from biometrias where codInternoColaboradores = @cod")
         Sql("delete from colaboradoresEquipamento where codInternoColaboradores = @cod")
         Sql("delete from colaboradores where codInterno = @cod")
@@ -53,13 +54,21 @@ Module Ajuda
         Next
     End Sub
 
-    ''' <summary>Puts a finger on the readers: a 64 by 48 PGM image.</summary>
-    Sub PorDedo()
+    ''' <summary>The database refuses to store the template "FALHA", as when an insert fails.</summary>
+    Sub Recusar()
+        Sql("create trigger recusa before insert on biometrias for each row if new.biometria = 'FALHA' then signal sqlstate '45000'; end if")
+    End Sub
+
+    ''' <summary>
+    ''' Puts a finger on the readers: a 64 by 48 PGM image; another passo is another finger, and 0 a
+    ''' flat image with no ridges.
+    ''' </summary>
+    Sub PorDedo(Optional ByVal passo As Integer = 7)
         Dim arquivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "dedo.pgm")
         Dim cabecalho As Byte() = Text.Encoding.ASCII.GetBytes("P5 64 48 255" & vbLf)
         Dim pixels(64 * 48 - 1) As Byte
         For i As Integer = 0 To pixels.Length - 1
-            pixels(i) = CByte((i * 7 + (i \ 64) * 37) Mod 256)
+            pixels(i) = CByte((i + (i \ 64) * 5) * passo Mod 256)
         Next
         IO.File.WriteAllBytes(arquivo, cabecalho.Concat(pixels).ToArray())
         Environment.SetEnvironmentVariable("FINGER_IMAGE", arquivo)

@@ -16,6 +16,11 @@ Public Class FormularioTestes
         Assert.Equal("1", form.LblContador.Text)
         Assert.Equal({"Topdata - Hamster DX"}, form.cmbHamster.Items.Cast(Of String).ToArray())
         form.Close()
+        form = Abrir(Codigo.ToString, "99")
+        Assert.Equal("Teste", form.lblFunc.Text)
+        Assert.Empty(form.cmbHamster.Items)
+        Assert.True(form.Coletor.Enabled)
+        form.Close()
     End Sub
 
     <Fact>
@@ -31,6 +36,7 @@ Public Class FormularioTestes
         Dim form As frm_cadBio = Nothing
         Dim textos = Responder(DialogResult.OK, Sub() form = Abrir("8999", "14"))
         Assert.Equal({"Funcionario não encontrado."}, textos)
+        form.btnAdd.PerformClick()
         form.Close()
     End Sub
 
@@ -63,13 +69,13 @@ Public Class FormularioTestes
 
     <Fact>
     Sub SalvarAvisaQuandoUmaBiometriaNaoGravaEMantemAberto()
+        Guardar(1, TipoBio.Topdata, "FALHA")
         Guardar(1, TipoBio.Topdata, "AAAA")
+        Recusar()
         Dim form = Abrir(Codigo.ToString, "14")
-        Sql("delete from biometrias where codInternoColaboradores = @cod")
-        Sql("delete from colaboradoresEquipamento where codInternoColaboradores = @cod")
-        Sql("delete from colaboradores where codInterno = @cod")
         Dim textos = Responder(DialogResult.OK, Sub() form.btn_salvar.PerformClick())
         Assert.Equal({"Erro ao salvar a Biometria"}, textos)
+        Assert.Equal({"AAAA"}, Guardadas().Select(Function(b) b.Biometria).ToArray())
         Assert.True(form.Visible)
         form.Close()
     End Sub

@@ -30,16 +30,30 @@ Public Class LeitoresTestes
         Dim bio = Guardadas().Single()
         Assert.Equal(TipoBio.Topdata, bio.TipoBio)
         Assert.Matches("^[0-9A-F]{800}$", bio.Biometria)
+        Dim leitor As New HamsterTopdata
+        Assert.Equal(bio.Biometria, leitor.ExtracaoBiometriaTopdata())
+        Assert.Equal(bio.Biometria, leitor.ExtracaoBiometriaTopdata())
     End Sub
 
     <Fact>
-    Sub TopdataRecusaATerceiraESemDedoFalha()
+    Sub TopdataRecusaATerceiraSemDedoFalhaEDedosDiferentesNaoConferem()
         Guardar(2, TipoBio.Topdata)
         Assert.Equal({"Número máximo de biometrias atingido para o Topdata"}, Adicionar("14"))
         NovoColaborador()
         TirarDedo()
-        Assert.Equal({"Falha ao capturar a digital"}, Adicionar("14"))
+        Assert.Equal({"Falha ao capturar a digital"}, Adicionar("14", Sub(form) Assert.True(form.btnAdd.Enabled)))
         Assert.Empty(Guardadas())
+        ' Another finger is put once the first capture asks for the finger to be lifted.
+        PorDedo()
+        Controle.status = Nothing
+        Task.Run(Sub()
+                     While Controle.status <> "Retire o dedo"
+                         Threading.Thread.Sleep(1)
+                     End While
+                     PorDedo(3)
+                 End Sub)
+        Assert.Null(New HamsterTopdata().ExtracaoBiometriaTopdata())
+        Assert.Equal("Digitais não conferem", Controle.status)
     End Sub
 
     <Theory>
@@ -82,13 +96,23 @@ Public Class LeitoresTestes
     <Fact>
     Sub ZPMTiraTresCapturasEDaOTemplateEmHexa()
         Dim mensagens As New List(Of String)
-        Dim ouvir As hamsterZPM.MessageEventEventHandler = Sub(msg, erro) mensagens.Add(msg)
+        ' After a capture of bad quality the finger is put back and taken again.
+        Dim ouvir As hamsterZPM.MessageEventEventHandler = Sub(msg, erro)
+                                                              mensagens.Add(msg)
+                                                              If msg = "Qualidade Ruim.Tente novamente." Then PorDedo()
+                                                          End Sub
         AddHandler hamsterZPM.MessageEvent, ouvir
         Try
+            Dim template As String
             Using zpm As New hamsterZPM
-                Assert.Matches("^[0-9A-F]{998}$", zpm.ObterBio(IntPtr.Zero))
+                template = zpm.ObterBio(IntPtr.Zero)
+                Assert.Matches("^[0-9A-F]{998}$", template)
             End Using
             Assert.Equal(4, mensagens.Count)
+            PorDedo(0)
+            Using zpm As New hamsterZPM
+                Assert.Equal(template, zpm.ObterBio(IntPtr.Zero))
+            End Using
             TirarDedo()
             Using zpm As New hamsterZPM
                 Assert.Equal("TimeOut.", Assert.Throws(Of Exception)(Function() zpm.ObterBio(IntPtr.Zero)).Message)
@@ -104,17 +128,24 @@ Public Class LeitoresTestes
         Dim bio = Guardadas().Single()
         Assert.Equal(TipoBio.ZPM_cama, bio.TipoBio)
         Assert.Equal(998, bio.Biometria.Length)
+        TirarDedo()
+        Assert.Equal("erro: TimeOut.", Adicionar("4", Sub(form) Assert.True(form.btnAdd.Enabled)).Last())
         Guardar(9, TipoBio.ZPM_cama)
         Assert.Equal({"Número máximo de biometrias atingido para o ZPM"}, Adicionar("4"))
     End Sub
 
     <Fact>
-    Sub KurumimGuardaOTemplateESemDedoNadaAcrescenta()
+    Sub KurumimGuardaOTemplateSemDedoNadaAcrescentaEUmaQueNaoGravaNaoPerdeAsOutras()
         Adicionar("12")
         Assert.Equal(TipoBio.KWREP, Guardadas().Single().TipoBio)
         TirarDedo()
         Adicionar("12")
         Assert.Single(Guardadas())
+        Guardar(1, TipoBio.KWREP, "FALHA")
+        Recusar()
+        PorDedo()
+        Assert.Equal({"Erro ao salvar biometria"}, Adicionar("12"))
+        Assert.Equal(2, Guardadas().Count)
     End Sub
 
 End Class
