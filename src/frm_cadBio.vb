@@ -155,10 +155,10 @@ Public Class frm_cadBio
 
                     Try
 
-                        cont_Pontos = idBio.Template(imageControlID, Largura, Altura)
+                        cont_Pontos = idBio.Template(imageControlID, Altura, Largura)
 
                         'Primeiro Assunto a Imagem
-                        Controle.imagemBio = MontarImagem(imageControlID, Largura, Altura)
+                        Controle.imagemBio = MontarImagem(imageControlID, Altura, Largura)
                         Me.pctBio.Image = Controle.imagemBio
 
                         If Not String.IsNullOrEmpty(cont_Pontos) Then
@@ -351,18 +351,18 @@ Public Class frm_cadBio
     Private Function MontarImagem(ByVal Imagem As Byte(), ByVal Altura As Integer, ByVal Largura As UInt32) As Bitmap
 
         Dim Fino As Bitmap
-        Dim Source As Long = 0
+        Dim Coluna As Long = 0
         Dim Valor As Integer
         Fino = New Bitmap(CInt(Largura), Altura)
         Dim Linha As Integer
         For Linha = 0 To Altura - 1
-            For Source = 0 To Largura - 1
+            For Coluna = 0 To Largura - 1
                 ' One byte per pixel, row by row: with Largura 4, row 2 column 1 reads byte 2*4+1
                 ' = 9, and that byte is used as the grey level for red, green and blue.
-                Valor = Imagem(((Linha * Largura) + Source))
-                Fino.SetPixel(Source, Linha, System.Drawing.Color.FromArgb(Valor, Valor, Valor))
+                Valor = Imagem(((Linha * Largura) + Coluna))
+                Fino.SetPixel(Coluna, Linha, System.Drawing.Color.FromArgb(Valor, Valor, Valor))
                 Application.DoEvents()
-            Next Source
+            Next Coluna
 
         Next Linha
 
