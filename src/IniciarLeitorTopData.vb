@@ -1,7 +1,6 @@
 Imports NITGEN.SDK.NBioBSP
 
 Public Class IniciarLeitorTopData
-    Dim [int] As Integer
     Dim NumDevice As UInteger
     Dim DeviceID() As Short
     Dim Ret As UInteger = 0

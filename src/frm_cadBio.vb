@@ -5,7 +5,7 @@ Imports System.Drawing.Imaging
 Imports System.Drawing.Drawing2D
 Imports CKREP3
 Imports System.Runtime.InteropServices
-Imports CIDBio
+Imports ControliD
 Public Class frm_cadBio
     Private func As Colaborador
     Private listBio As New List(Of Biometria)
@@ -180,7 +180,7 @@ Public Class frm_cadBio
             If cmbHamster.SelectedItem.ToString = "Proveu - Kurumim REP 3" Then
                 Dim Template As String = String.Empty
                 ' The Kurumim template is passed on even when empty; SalvarTemplate drops it.
-                Dim retCKRep = CKREP.Capturar1Digital(Me.pctBio.Handle, 120, Template)
+                CKREP.Capturar1Digital(Me.pctBio.Handle, 120, Template)
 
                 'dados repassados via delegate
                 SyncLock Me

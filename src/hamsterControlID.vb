@@ -9,7 +9,7 @@ Imports ControliD
 Public Class HamsterControlID
     Implements IDisposable
 
-#Region ""
+#Region "Variaveis"
 
     Dim _PrimeiroTemplate As String = String.Empty
     Dim _ImagemPrimeiraBiometria As Byte()
